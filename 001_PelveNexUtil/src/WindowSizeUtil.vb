@@ -28,6 +28,7 @@ Public Class WindowSizeUtil
             With _window
                 Dim size As New Size(.Width, .Height)
                 My.Settings(_settingName) = size
+                My.Settings.Save()
             End With
         End If
     End Sub
