@@ -71,7 +71,7 @@ namespace ShutdownTaskChecker.Model.EntityFramework
         /// DBファイルのあるフォルダ絶対パスを取得します
         /// </summary>
         /// <returns></returns>
-        private static string GetDbFolder()
+        internal static string GetDbFolder()
         {
             var piApplicationLocalData = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData);
             // Goes one level above the local application data folder, so DATA_FOLDER is resolved

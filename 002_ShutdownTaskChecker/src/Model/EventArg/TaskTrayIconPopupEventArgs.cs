@@ -1,0 +1,8 @@
+using System;
+
+namespace ShutdownTaskChecker.Model.EventArg
+{
+    public class TaskTrayIconPopupEventArgs : EventArgs
+    {
+    }
+}

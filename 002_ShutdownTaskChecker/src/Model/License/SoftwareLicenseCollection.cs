@@ -1,0 +1,8 @@
+using System.Collections.ObjectModel;
+
+namespace ShutdownTaskChecker.Model.License
+{
+    public class SoftwareLicenseCollection : ObservableCollection<SoftwareLicenseModel>
+    {
+    }
+}
