@@ -94,8 +94,9 @@ namespace ShutdownTaskChecker.BusinessLogic
             if (e.OriginalSource is Hyperlink)
             {
                 // The clicked hyperlink's DataContext is expected to be a SoftwareLicenseModel
-                // from the Components list.
+                // from the Components list; its licence opens in the default browser.
                 SoftwareLicenseModel model = (SoftwareLicenseModel)((Hyperlink)e.OriginalSource).DataContext;
+                System.Diagnostics.Process.Start(model.Url);
             }
 
         }

@@ -1,15 +1,11 @@
-using Hardcodet.Wpf.TaskbarNotification;
 using ShutdownTaskChecker.Properties;
 using PelveNex.BusinessLogic;
 using PelveNex.Util;
-using PelveNex.View.Window;
 using PelveNex.ViewModel;
-using PelveNex.WindowsAPI;
 using ShutdownTaskChecker.Model.CheckList;
 using ShutdownTaskChecker.Model.EntityFramework;
 using ShutdownTaskChecker.Model.Google;
 using ShutdownTaskChecker.Model.OneDrive;
-using ShutdownTaskChecker.View.Popup;
 using ShutdownTaskChecker.ViewModel;
 using System;
 using System.Security.Principal;
@@ -18,7 +14,6 @@ using System.Windows;
 using System.Windows.Interop;
 using Google;
 using Microsoft.OneDrive.Sdk;
-using PelveNex.Exceptions;
 
 namespace ShutdownTaskChecker.BusinessLogic
 {

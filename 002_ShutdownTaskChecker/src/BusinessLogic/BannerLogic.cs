@@ -1,14 +1,10 @@
-using Hardcodet.Wpf.TaskbarNotification;
 using PelveNex.BusinessLogic;
 using PelveNex.Util;
-using PelveNex.View.Window;
 using PelveNex.ViewModel;
-using PelveNex.WindowsAPI;
 using ShutdownTaskChecker.Model.CheckList;
 using ShutdownTaskChecker.Model.EntityFramework;
 using ShutdownTaskChecker.Model.Google;
 using ShutdownTaskChecker.Model.OneDrive;
-using ShutdownTaskChecker.View.Popup;
 using ShutdownTaskChecker.ViewModel;
 using System.Security.Principal;
 using System.Timers;

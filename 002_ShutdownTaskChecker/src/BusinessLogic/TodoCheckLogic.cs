@@ -1,5 +1,4 @@
 using PelveNex.BusinessLogic;
-using PelveNex.DataGridUtils;
 using PelveNex.ViewModel;
 using ShutdownTaskChecker.Model;
 using ShutdownTaskChecker.Model.CheckList;
@@ -39,12 +38,12 @@ namespace ShutdownTaskChecker.BusinessLogic
             if (unchecks.Count>0)
             {
                 _vm.UnCheckdMessageColor = Brushes.Red;
-                _vm.UnCheckdMessage = PelveNex.Util.XmlMessageUtil.GetMessageAsAid(Properties.ApplicationResource.TodoCheckLogicNoCheck,unchecks.Count.ToString());
+                _vm.UnCheckdMessage = PelveNex.Util.XmlMessageUtil.GetMessageAsAid(ApplicationResource.TodoCheckLogicNoCheck,unchecks.Count.ToString());
             }
             else
             {
                 _vm.UnCheckdMessageColor = Brushes.Green;
-                _vm.UnCheckdMessage = PelveNex.Util.XmlMessageUtil.GetMessageAsAid(Properties.ApplicationResource.TodoCheckLogicAllChecked);
+                _vm.UnCheckdMessage = PelveNex.Util.XmlMessageUtil.GetMessageAsAid(ApplicationResource.TodoCheckLogicAllChecked);
             }
         }
         /// <summary>

@@ -152,27 +152,5 @@ namespace ShutdownTaskChecker.ViewModel
         }
 
         #endregion
-
-        #region Event
-
-        /// <summary>
-        /// Event handler for Obtaining DataGrid.
-        /// </summary>
-        public event EventHandler<ObtainingGridEventArgs> ObtainingGridEvent = (e, f) => { };
-
-        /// <summary>
-        /// Raise Event for obtain DataGrid.
-        /// </summary>
-        /// <returns>DataGrid</returns>
-        public DataGrid RaiseObtainingGridEvent()
-        {
-            var instance = new ObtainingGridEventArgs();
-            // Handlers run synchronously and are expected to put the grid into Instance before
-            // this returns. If several handlers set it, the last one wins.
-            this.ObtainingGridEvent(this, instance);
-            return instance.Instance;
-        }
-
-        #endregion
     }
 }
