@@ -14,7 +14,6 @@ namespace ShutdownTaskChecker.Model
     /// <summary>
     /// The check list as it is saved, with the audit state and the rules that pick the items due.
     /// </summary>
-    [Serializable]
     public class CheckItemListModel : ICloneable, INotifyPropertyChanged
     {
         private ObservableCollection<UserCheckItemV2> _checkItemList = new ObservableCollection<UserCheckItemV2>();
@@ -22,7 +21,6 @@ namespace ShutdownTaskChecker.Model
         private DateTime? _approvalTodoListDate;
         private List<UserCheckItem> _todoList = new List<UserCheckItem>();
 
-        [field: NonSerialized]
         public event PropertyChangedEventHandler PropertyChanged;
 
         public ObservableCollection<UserCheckItemV2> CheckItemList
