@@ -63,6 +63,26 @@ namespace ShutdownTaskChecker.Tests
         }
 
         [Fact]
+        public void TodoListIsReplacedOnlyWhenTheItemsDueChange()
+        {
+            var list = List(Item("open"), Item("later", i => i.StartDate = DateTime.Today.AddDays(1)));
+            var first = list.CreateToDoChecks();
+            int raised = 0;
+            list.PropertyChanged += (sender, e) => raised++;
+
+            Assert.Same(first, list.CreateToDoChecks());
+            Assert.Equal(0, raised);
+
+            list.CheckItemList[1].StartDate = DateTime.Today;
+            var second = list.CreateToDoChecks();
+
+            Assert.NotSame(first, second);
+            Assert.Same(second, list.TodoList);
+            Assert.Equal(new[] { "open", "later" }, second.Select(i => i.Comment));
+            Assert.Equal(1, raised);
+        }
+
+        [Fact]
         public void TickFromAnEarlierDayCountsAsUnticked()
         {
             var list = List(

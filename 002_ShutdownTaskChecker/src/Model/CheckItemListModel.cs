@@ -93,6 +93,8 @@ namespace ShutdownTaskChecker.Model
         /// <summary>
         /// Refreshes TodoList with the items due now. An item not updated since today's start time
         /// (midnight when it has none) was ticked on an earlier day and counts as unticked again.
+        /// TodoList stays the same list, with no change raised, while the same items are due, so a
+        /// grid bound to it does not load its rows again.
         /// </summary>
         public List<UserCheckItem> CreateToDoChecks()
         {
@@ -106,8 +108,11 @@ namespace ShutdownTaskChecker.Model
                     item.Checked = false;
                 }
             }
-            this.TodoList = todo;
-            return todo;
+            if (!todo.SequenceEqual(this.TodoList))
+            {
+                this.TodoList = todo;
+            }
+            return this.TodoList;
         }
 
         /// <summary>
