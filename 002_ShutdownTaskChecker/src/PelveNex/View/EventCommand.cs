@@ -1,7 +1,6 @@
 using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Controls.Primitives;
-using System.Windows.Documents;
 using System.Windows.Input;
 
 namespace PelveNex.View
@@ -9,7 +8,7 @@ namespace PelveNex.View
     /// <summary>
     /// Hands element events to commands with their event args: EventCommand.LoadingRow on a
     /// DataGrid, and EventCommand.Click on an element for the Click of the buttons, check boxes and
-    /// hyperlinks inside it.
+    /// hyperlinks inside it (Hyperlink.ClickEvent is ButtonBase.ClickEvent, so one handler serves all).
     /// </summary>
     public static class EventCommand
     {
@@ -62,9 +61,7 @@ namespace PelveNex.View
         {
             if (e.OldValue == null)
             {
-                RoutedEventHandler handler = (s, args) => Execute(GetClick(element), args);
-                ((UIElement)element).AddHandler(ButtonBase.ClickEvent, handler);
-                ((UIElement)element).AddHandler(Hyperlink.ClickEvent, handler);
+                ((UIElement)element).AddHandler(ButtonBase.ClickEvent, new RoutedEventHandler((s, args) => Execute(GetClick(element), args)));
             }
         }
     }
