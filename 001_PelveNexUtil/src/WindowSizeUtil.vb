@@ -6,7 +6,7 @@ Public Class WindowSizeUtil
 
     ''' <summary>
     ''' name must be a My.Settings property of type Size. The size is restored on Loaded and
-    ''' saved on every resize.
+    ''' saved on every resize after that.
     ''' </summary>
     Public Sub New(window As Window, name As String)
         _window = window
@@ -23,8 +23,8 @@ Public Class WindowSizeUtil
 
     Private Sub _window_SizeChanged(sender As Object, e As SizeChangedEventArgs) Handles _window.SizeChanged
         ' Only normal-state sizes are stored, so maximizing or minimizing does not overwrite
-        ' the restored size.
-        If _window.WindowState = WindowState.Normal Then
+        ' the restored size; nor does the first layout, which runs before Loaded restores it.
+        If _window.IsLoaded AndAlso _window.WindowState = WindowState.Normal Then
             With _window
                 Dim size As New Size(.Width, .Height)
                 My.Settings(_settingName) = size

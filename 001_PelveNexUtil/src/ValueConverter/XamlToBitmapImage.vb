@@ -51,7 +51,11 @@ Namespace ValueConverter
                     bmpEncoder.Save(contentstream)
                     ' Rewind so the Bitmap reads the PNG from its first byte.
                     contentstream.Position = 0
-                    Return New System.Drawing.Bitmap(contentstream)
+                    ' A Bitmap needs its stream for as long as it lives, so a copy that owns its
+                    ' pixels is returned.
+                    Using bmp As New System.Drawing.Bitmap(contentstream)
+                        Return New System.Drawing.Bitmap(bmp)
+                    End Using
                 End Using
             End Using
 
