@@ -115,7 +115,10 @@ namespace ShutdownTaskChecker.BusinessLogic
                     else
                     {
                         con = new GoogleDrive();
-                        await con.Connect();
+                        if (!await con.Connect())
+                        {
+                            return false;
+                        }
                     }
                     //---get file
                     ctrl.Comment = ApplicationResource.CreateItemListLogicGetDataFromNetwork.GetMessageAsAid();
@@ -128,17 +131,21 @@ namespace ShutdownTaskChecker.BusinessLogic
                     var res = await con.GetFolder(SHUTDOWN_FOLDER);
                     if (await res.ExistFile(SHUTDOWN_CHECKER_V1))
                     {
-                        var telistta = await (await res.GetFile(SHUTDOWN_CHECKER_V1)).GetContent();
-                        // Reset the remote content stream before copying so the whole file is
-                        // taken, not just what follows an earlier read.
-                        telistta.Position = 0;
-                        await telistta.CopyToAsync(v1mem);
+                        using (var telistta = await (await res.GetFile(SHUTDOWN_CHECKER_V1)).GetContent())
+                        {
+                            // Reset the remote content stream before copying so the whole file is
+                            // taken, not just what follows an earlier read.
+                            telistta.Position = 0;
+                            await telistta.CopyToAsync(v1mem);
+                        }
                     }
                     if (await res.ExistFile(SHUTDOWN_CHECKER_V2))
                     {
-                        var telistta = await (await res.GetFile(SHUTDOWN_CHECKER_V2)).GetContent();
-                        telistta.Position = 0;
-                        await telistta.CopyToAsync(v2mem);
+                        using (var telistta = await (await res.GetFile(SHUTDOWN_CHECKER_V2)).GetContent())
+                        {
+                            telistta.Position = 0;
+                            await telistta.CopyToAsync(v2mem);
+                        }
                     }
 
                     return true;
@@ -404,7 +411,10 @@ namespace ShutdownTaskChecker.BusinessLogic
                     else
                     {
                         con = new GoogleDrive();
-                        await con.Connect();
+                        if (!await con.Connect())
+                        {
+                            return false;
+                        }
                     }
                     //---get file
                     ctrl.Comment = ApplicationResource.CreateItemListLogicGetDataFromNetwork.GetMessageAsAid();
@@ -419,9 +429,11 @@ namespace ShutdownTaskChecker.BusinessLogic
                     // in the uploaded file; only the v2 file is ever written.
                     if (await res.ExistFile(SHUTDOWN_CHECKER_V2))
                     {
-                        var telistta = await (await res.GetFile(SHUTDOWN_CHECKER_V2)).GetContent();
-                        telistta.Position = 0;
-                        await telistta.CopyToAsync(mem);
+                        using (var telistta = await (await res.GetFile(SHUTDOWN_CHECKER_V2)).GetContent())
+                        {
+                            telistta.Position = 0;
+                            await telistta.CopyToAsync(mem);
+                        }
                         mem.Position = 0;
                         items = await XmlSerializerUtil.Load<ObservableCollection<UserCheckItemV2>>(mem);
                     }

@@ -47,48 +47,49 @@ namespace ShutdownTaskChecker.BusinessLogic
             // view model only after the await.
             await Task.Run(() =>
             {
-                // This context is never disposed.
-                SQLiteDbContext db = new SQLiteDbContext();
-                foreach (CheckMainRow main in db.CheckMain)
+                using (SQLiteDbContext db = new SQLiteDbContext())
                 {
-                    bool tmpAuditResult = true;
-                    StringBuilder sb = new StringBuilder();//出力結果
-                    // Rows match on an exact InsertDate value, not only on the same day.
-                    CheckDataRow[] data_r = (from d in db.CheckData where d.InsertDate.HasValue && d.InsertDate.Value == main.InsertDate select d).ToArray();
-                    for (int i = 0; i < data_r.Length; i++)
+                    foreach (CheckMainRow main in db.CheckMain)
                     {
-                        CheckDataRow data = data_r[i];
-                        // A null check counts as unchecked, so the run fails the audit.
-                        if (!data.IsChecked.HasValue || (data.IsChecked.HasValue && data.IsChecked == false))
+                        bool tmpAuditResult = true;
+                        StringBuilder sb = new StringBuilder();//出力結果
+                        // Rows match on an exact InsertDate value, not only on the same day.
+                        CheckDataRow[] data_r = (from d in db.CheckData where d.InsertDate.HasValue && d.InsertDate.Value == main.InsertDate select d).ToArray();
+                        for (int i = 0; i < data_r.Length; i++)
                         {
-                            tmpAuditResult = false;
+                            CheckDataRow data = data_r[i];
+                            // A null check counts as unchecked, so the run fails the audit.
+                            if (!data.IsChecked.HasValue || (data.IsChecked.HasValue && data.IsChecked == false))
+                            {
+                                tmpAuditResult = false;
+                            }
+                            // A null check leaves the result text empty.
+                            string result = string.Empty;
+                            if (data.IsChecked.HasValue && data.IsChecked.Value)
+                            {
+                                result = XmlMessageUtil.GetMessageAsAid(ApplicationResource.OneCheckResult1);
+                            }
+                            if (data.IsChecked.HasValue && !data.IsChecked.Value)
+                            {
+                                result = XmlMessageUtil.GetMessageAsAid(ApplicationResource.OneCheckResult2);
+                            }
+                            sb.Append(XmlMessageUtil.GetMessageAsAid(ApplicationResource.LogFormat, data.Name, data.LastUpdate.ToString(), result));
+                            // No line break after the last row, so the text has no trailing empty
+                            // line.
+                            if (i < data_r.Length - 1)
+                            {
+                                sb.Append(NEW_LINE);
+                            }
                         }
-                        // A null check leaves the result text empty.
-                        string result = string.Empty;
-                        if (data.IsChecked.HasValue && data.IsChecked.Value)
+                        AuditLogModel m = new AuditLogModel()
                         {
-                            result = XmlMessageUtil.GetMessageAsAid(ApplicationResource.OneCheckResult1);
-                        }
-                        if (data.IsChecked.HasValue && !data.IsChecked.Value)
-                        {
-                            result = XmlMessageUtil.GetMessageAsAid(ApplicationResource.OneCheckResult2);
-                        }
-                        sb.Append(XmlMessageUtil.GetMessageAsAid(ApplicationResource.LogFormat, data.Name, data.LastUpdate.ToString(), result));
-                        // No line break after the last row, so the text has no trailing empty
-                        // line.
-                        if (i < data_r.Length - 1)
-                        {
-                            sb.Append(NEW_LINE);
-                        }
+                            InsertDate = main.InsertDate,
+                            IsAudit = main.IsNeedAudit,
+                            AuditResult = tmpAuditResult,
+                            CheckResult = sb.ToString(),
+                        };
+                        list.Add(m);
                     }
-                    AuditLogModel m = new AuditLogModel()
-                    {
-                        InsertDate = main.InsertDate,
-                        IsAudit = main.IsNeedAudit,
-                        AuditResult = tmpAuditResult,
-                        CheckResult = sb.ToString(),
-                    };
-                    list.Add(m);
                 }
             });
             // Reversed so the newest runs show first, on the assumption that CheckMain returns

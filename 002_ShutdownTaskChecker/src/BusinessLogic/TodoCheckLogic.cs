@@ -99,13 +99,15 @@ namespace ShutdownTaskChecker.BusinessLogic
                 var checkTime = DateTime.Now;
                 // The context is created and saved inside the background task, so the database
                 // write stays off the UI thread.
-                var dbContext = new SQLiteDbContext();
-                var mainRow = ApplicationDatas.GetInstance().CheckItems.GetDbLogCheckMainRow(checkTime);
-                dbContext.CheckMain.Add(mainRow);
-                var dataRows = ApplicationDatas.GetInstance().CheckItems.GetDbLogCheckDatas(checkTime);
-                dbContext.CheckData.AddRange(dataRows);
-                // Nothing is written until this single SaveChanges call at the end.
-                dbContext.SaveChanges();
+                using (var dbContext = new SQLiteDbContext())
+                {
+                    var mainRow = ApplicationDatas.GetInstance().CheckItems.GetDbLogCheckMainRow(checkTime);
+                    dbContext.CheckMain.Add(mainRow);
+                    var dataRows = ApplicationDatas.GetInstance().CheckItems.GetDbLogCheckDatas(checkTime);
+                    dbContext.CheckData.AddRange(dataRows);
+                    // Nothing is written until this single SaveChanges call at the end.
+                    dbContext.SaveChanges();
+                }
             });
         }
         /// <summary>

@@ -7,7 +7,7 @@ namespace ShutdownTaskChecker.Model.EntityFramework
 {
     /// <summary>
     /// Entity Framework context over a per-user SQLite file; each instance opens its own connection
-    /// to the path fixed once by the static constructor.
+    /// to the path fixed once by the static constructor, and closes it when disposed.
     /// </summary>
     class SQLiteDbContext : DbContext
     {
@@ -60,7 +60,7 @@ namespace ShutdownTaskChecker.Model.EntityFramework
         /// <summary>
         /// .ctor
         /// </summary>
-        public SQLiteDbContext() : base(new SQLiteConnection("DATA Source=" + s_migrationSqlitePath), false)
+        public SQLiteDbContext() : base(new SQLiteConnection("DATA Source=" + s_migrationSqlitePath), true)
         {
 
         }

@@ -1,4 +1,5 @@
 using Google.Apis.Auth.OAuth2;
+using Google.Apis.Auth.OAuth2.Responses;
 using Google.Apis.Drive.v3;
 using Google.Apis.Services;
 using Google.Apis.Util.Store;
@@ -21,6 +22,7 @@ namespace ShutdownTaskChecker.Model.Network
         /// <summary>
         /// Signs in with the client secret resource; the first time, and whenever the saved token
         /// no longer works, the browser asks the user. The token is kept in a per-user folder.
+        /// False when the user refuses or the sign-in fails.
         /// </summary>
         public override async Task<bool> Connect()
         {
@@ -28,8 +30,15 @@ namespace ShutdownTaskChecker.Model.Network
             using (var secret = new MemoryStream(ApplicationResource.client_secret))
             {
                 var tokenFolder = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "ShutdownTaskChecker", "GoogleDrive");
-                credential = await GoogleWebAuthorizationBroker.AuthorizeAsync(GoogleClientSecrets.FromStream(secret).Secrets,
-                    new[] { DriveService.Scope.DriveFile }, "user", CancellationToken.None, new FileDataStore(tokenFolder, true));
+                try
+                {
+                    credential = await GoogleWebAuthorizationBroker.AuthorizeAsync(GoogleClientSecrets.FromStream(secret).Secrets,
+                        new[] { DriveService.Scope.DriveFile }, "user", CancellationToken.None, new FileDataStore(tokenFolder, true));
+                }
+                catch (TokenResponseException)
+                {
+                    return false;
+                }
             }
             this._service = new DriveService(new BaseClientService.Initializer
             {
