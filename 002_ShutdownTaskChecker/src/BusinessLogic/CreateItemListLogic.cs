@@ -102,13 +102,13 @@ namespace ShutdownTaskChecker.BusinessLogic
                             else
                             {
                                 ctrl.EnabledCancelButton = true;
-                                await con.DissConeect();
+                                await con.Disconnect();
                                 return false;
                             }
                         }
                         catch (Exception e)
                         {
-                            await con.DissConeect();
+                            await con.Disconnect();
                             return false;
                         }
                     }
@@ -398,13 +398,13 @@ namespace ShutdownTaskChecker.BusinessLogic
                             else
                             {
                                 ctrl.EnabledCancelButton = true;
-                                await con.DissConeect();
+                                await con.Disconnect();
                                 return false;
                             }
                         }
                         catch (Exception e)
                         {
-                            await con.DissConeect();
+                            await con.Disconnect();
                             return false;
                         }
                     }

@@ -19,7 +19,7 @@ namespace ShutdownTaskChecker.Model.Network
         /// </summary>
         public abstract object GetToken();
 
-        public abstract Task DissConeect();
+        public abstract Task Disconnect();
 
         /// <summary>
         /// The drive's top folder.

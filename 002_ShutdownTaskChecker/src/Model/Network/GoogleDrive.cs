@@ -54,7 +54,7 @@ namespace ShutdownTaskChecker.Model.Network
         /// </summary>
         public override object GetToken() => null;
 
-        public override Task DissConeect()
+        public override Task Disconnect()
         {
             this._service?.Dispose();
             return Task.CompletedTask;

@@ -58,7 +58,7 @@ namespace ShutdownTaskChecker.Model.Network
         /// </summary>
         public override object GetToken() => this._cache.GetCacheBlob();
 
-        public override Task DissConeect() => this._provider.SignOutAsync();
+        public override Task Disconnect() => this._provider.SignOutAsync();
 
         protected override AbstractConnectionFolder Root => this._root;
     }
