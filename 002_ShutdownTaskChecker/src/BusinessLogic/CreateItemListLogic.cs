@@ -259,7 +259,7 @@ namespace ShutdownTaskChecker.BusinessLogic
                 else
                 {
                     var msg = ApplicationResource.CreateItemListLogicDownloadError.GetMessageAsAid();
-                    RaiseShowDaialogEvent(new MessageOkDialog(MessageKind.Error, msg));
+                    RaiseShowDialogEvent(new MessageOkDialog(MessageKind.Error, msg));
                 }
             }
         }
@@ -272,7 +272,7 @@ namespace ShutdownTaskChecker.BusinessLogic
             var today = DateTime.Today;//current date
             var idat = _vm.TempItems;
             string msgsp = ApplicationResource.CreateItemListLogicSPDeleteConfirm.GetMessageAsAid();
-            bool resultOK = RaiseShowDaialogEvent(new MessageYesNoDialog(
+            bool resultOK = RaiseShowDialogEvent(new MessageYesNoDialog(
                 MessageKind.Question, msgsp));
             if (resultOK)
             {
@@ -288,7 +288,7 @@ namespace ShutdownTaskChecker.BusinessLogic
                 }
 
                 string msgsps = ApplicationResource.CreateItemListLogicSPDeleteSuccess.GetMessageAsAid();
-                RaiseShowDaialogEvent(new MessageOkDialog(
+                RaiseShowDialogEvent(new MessageOkDialog(
                     MessageKind.Information, msgsps));
             }
 
@@ -311,7 +311,7 @@ namespace ShutdownTaskChecker.BusinessLogic
         public async Task OkCommand(Object o)
         {
             string msg = ApplicationResource.CreateItemListLogicNextConfirm.GetMessageAsAid();
-            var dlgresult = RaiseShowDaialogEvent(new MessageYesNoDialog(MessageKind.Question, msg));
+            var dlgresult = RaiseShowDialogEvent(new MessageYesNoDialog(MessageKind.Question, msg));
             if (dlgresult)
             {
                 var app = ApplicationDatas.GetInstance();
@@ -352,7 +352,7 @@ namespace ShutdownTaskChecker.BusinessLogic
         public void UploadCommand(Object o)
         {
             string msg = ApplicationResource.CreateItemListLogicUploadConfirm.GetMessageAsAid();
-            bool resultOK = RaiseShowDaialogEvent(new MessageYesNoDialog(
+            bool resultOK = RaiseShowDialogEvent(new MessageYesNoDialog(
                  MessageKind.Question, msg));
             if (!resultOK)
             {
@@ -475,12 +475,12 @@ namespace ShutdownTaskChecker.BusinessLogic
                 if (((ProgressBarWindowViewModel)RaiseShowWindowEvent(typeof(ProgressBarWindow), work, true)).Result)
                 {
                     string msgOk = ApplicationResource.CreateItemListLogicUploadSuccess.GetMessageAsAid();
-                    RaiseShowDaialogEvent(new MessageOkDialog(MessageKind.Information, msgOk));
+                    RaiseShowDialogEvent(new MessageOkDialog(MessageKind.Information, msgOk));
                 }
                 else
                 {
                     var msgErr = ApplicationResource.CreateItemListLogicUploadError.GetMessageAsAid();
-                    RaiseShowDaialogEvent(new MessageOkDialog(MessageKind.Error, msgErr));
+                    RaiseShowDialogEvent(new MessageOkDialog(MessageKind.Error, msgErr));
                 }
             }
         }

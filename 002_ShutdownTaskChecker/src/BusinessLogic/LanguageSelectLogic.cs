@@ -43,19 +43,19 @@ namespace ShutdownTaskChecker.BusinessLogic
             if (string.IsNullOrEmpty(_vm.SelectLanguageId))
             {
                 string msg = XmlMessageUtil.GetMessageAsAid(ApplicationResource.LanguageSelectLogicNeedSelect);
-                RaiseShowDaialogEvent(new MessageOkDialog(DialogUtil.MessageKind.Warning, msg));
+                RaiseShowDialogEvent(new MessageOkDialog(DialogUtil.MessageKind.Warning, msg));
             }
             else
             {
-                // Resulat tells the caller whether the choice should be applied.
-                this._vm.Resulat = true;
+                // Result tells the caller whether the choice should be applied.
+                this._vm.Result = true;
                 RaiseCloseWindowEvent();
             }
         }
 
         public void CANCEL_CLICK(object param)
         {
-            this._vm.Resulat = false;
+            this._vm.Result = false;
             RaiseCloseWindowEvent();
         }
     }

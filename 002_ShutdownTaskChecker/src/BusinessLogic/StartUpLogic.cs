@@ -273,7 +273,7 @@ namespace ShutdownTaskChecker.BusinessLogic
                 // dialog closes.
                 dat.CommonDatas.LanguageFile = vm.SelectLanguage.Label;
                 await XmlSerializerUtil.Save(dat.CommonDatas, filePath);
-                this.RaiseShowDaialogEvent(new MessageOkDialog(DialogUtil.MessageKind.Confirm, XmlMessageUtil.GetMessageAsAid(ApplicationResource.StartUpLogicLocalizeRestart)));
+                this.RaiseShowDialogEvent(new MessageOkDialog(DialogUtil.MessageKind.Confirm, XmlMessageUtil.GetMessageAsAid(ApplicationResource.StartUpLogicLocalizeRestart)));
                 Application.Current.Shutdown();
             }
         }
@@ -286,7 +286,7 @@ namespace ShutdownTaskChecker.BusinessLogic
             if (!dat.CommonDatas.IsNotExecuteRegistryCheck && RegistryCheck.CheckNgRegistry())//レジストのチェックを行わない設定がされている場合は、スルー
             {
                 //「レジストチェックで異常ありました。アプリが動作しない可能性があります、回避方法はURLを見てください」
-                bool ret = this.RaiseShowDaialogEvent(new MessageYesNoDialog(DialogUtil.MessageKind.Confirm, XmlMessageUtil.GetMessageAsAid(ApplicationResource.StartUpLogicRegistryCheckNg)));
+                bool ret = this.RaiseShowDialogEvent(new MessageYesNoDialog(DialogUtil.MessageKind.Confirm, XmlMessageUtil.GetMessageAsAid(ApplicationResource.StartUpLogicRegistryCheckNg)));
                 if (!ret)
                 {
                     dat.CommonDatas.IsNotExecuteRegistryCheck = true;
@@ -375,13 +375,13 @@ namespace ShutdownTaskChecker.BusinessLogic
                 }
             }
             LanguageSelectViewModel vm = (LanguageSelectViewModel)this.RaiseShowWindowEvent(typeof(LanguageSelect), typeof(LanguageSelectW8), model, true);
-            if (vm.Resulat)
+            if (vm.Result)
             {
                 //設定ファイルパス
                 String setPath = ApplicationDatas.GetSettingDataPath();
                 dat.CommonDatas.LanguageFile = vm.SelectLanguage.Label;
                 await XmlSerializerUtil.Save(dat.CommonDatas, setPath);
-                this.RaiseShowDaialogEvent(new MessageOkDialog(DialogUtil.MessageKind.Confirm, XmlMessageUtil.GetMessageAsAid(ApplicationResource.StartUpLogicLocalizeRestart)));
+                this.RaiseShowDialogEvent(new MessageOkDialog(DialogUtil.MessageKind.Confirm, XmlMessageUtil.GetMessageAsAid(ApplicationResource.StartUpLogicLocalizeRestart)));
                 // The app exits after a language change, since new texts take effect only on
                 // restart.
                 Application.Current.Shutdown();

@@ -151,9 +151,9 @@ namespace ShutdownTaskChecker.ViewModel
         }
 
         /// <summary>
-        /// Resulat.
+        /// Result.
         /// </summary>
-        public bool Resulat { get; set; }
+        public bool Result { get; set; }
         #endregion
 
         #region Command

@@ -36,7 +36,7 @@ namespace PelveNex.BusinessLogic
         /// <summary>
         /// Shows the message; true for OK or Yes.
         /// </summary>
-        public bool RaiseShowDaialogEvent(MessageOkDialog dialog)
+        public bool RaiseShowDialogEvent(MessageOkDialog dialog)
         {
             return this.ViewModel.RaiseShowDialogEvent(dialog);
         }
