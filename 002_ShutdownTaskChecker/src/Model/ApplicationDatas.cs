@@ -27,7 +27,7 @@ namespace ShutdownTaskChecker.Model
         /// </summary>
         public static string GetSettingDataPath()
         {
-            return Path.Combine(Path.GetDirectoryName(SQLiteDbContext.GetDbFolder()), SETTING_FILE);
+            return Path.Combine(Path.GetDirectoryName(SQLiteDbContext.GetDbPath()), SETTING_FILE);
         }
 
         /// <summary>
@@ -35,7 +35,7 @@ namespace ShutdownTaskChecker.Model
         /// </summary>
         public static string GetCheckDataPath()
         {
-            return Path.Combine(Path.GetDirectoryName(SQLiteDbContext.GetDbFolder()), CHECK_DATA_FILE);
+            return Path.Combine(Path.GetDirectoryName(SQLiteDbContext.GetDbPath()), CHECK_DATA_FILE);
         }
     }
 }

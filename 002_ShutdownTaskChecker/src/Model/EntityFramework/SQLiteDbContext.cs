@@ -15,7 +15,7 @@ namespace ShutdownTaskChecker.Model.EntityFramework
         private const string DB_FILE = "LogDb.db";
         private const string DATA_FOLDER = @"Local\JalvaZa\ShutdownTodoChecker\common";
 
-        private static string s_migrationSqlitePath;
+        private static string s_dbPath;
 
 
         /// <summary>
@@ -39,7 +39,7 @@ namespace ShutdownTaskChecker.Model.EntityFramework
             // Seed database shipped next to the executable; it is copied only when no per-user
             // copy exists, so an existing log is never overwritten.
             var dbFile = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, DB_FILE);
-            var path = GetDbFolder();
+            var path = GetDbPath();
 
             if (!File.Exists(path))
             {
@@ -53,14 +53,14 @@ namespace ShutdownTaskChecker.Model.EntityFramework
                 File.Copy(dbFile, path);
             }
 
-            s_migrationSqlitePath = path;
+            s_dbPath = path;
 
         }
 
         /// <summary>
         /// .ctor
         /// </summary>
-        public SQLiteDbContext() : base(new SQLiteConnection("DATA Source=" + s_migrationSqlitePath), true)
+        public SQLiteDbContext() : base(new SQLiteConnection("DATA Source=" + s_dbPath), true)
         {
 
         }
@@ -68,16 +68,16 @@ namespace ShutdownTaskChecker.Model.EntityFramework
 
 
         /// <summary>
-        /// DBファイルのあるフォルダ絶対パスを取得します
+        /// DBファイルの絶対パスを取得します
         /// </summary>
         /// <returns></returns>
-        internal static string GetDbFolder()
+        internal static string GetDbPath()
         {
-            var piApplicationLocalData = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData);
+            var localAppData = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData);
             // Goes one level above the local application data folder, so DATA_FOLDER is resolved
             // against its parent rather than inside it.
-            var piAppDataFolder = Directory.GetParent(piApplicationLocalData).ToString();
-            return Path.Combine(new[] { piAppDataFolder, DATA_FOLDER, DB_FILE });
+            var appDataFolder = Directory.GetParent(localAppData).ToString();
+            return Path.Combine(appDataFolder, DATA_FOLDER, DB_FILE);
         }
 
 
