@@ -76,7 +76,7 @@ namespace ShutdownTaskChecker.BusinessLogic
                             {
                                 con = new OneDrive(app.CommonDatas.OneDriveToken);
                             }
-                            catch (Exception e)
+                            catch (Exception)
                             {
                                 con = new OneDrive();
                             }
@@ -106,7 +106,7 @@ namespace ShutdownTaskChecker.BusinessLogic
                                 return false;
                             }
                         }
-                        catch (Exception e)
+                        catch (Exception)
                         {
                             await con.Disconnect();
                             return false;
@@ -131,20 +131,20 @@ namespace ShutdownTaskChecker.BusinessLogic
                     var res = await con.GetFolder(SHUTDOWN_FOLDER);
                     if (await res.ExistFile(SHUTDOWN_CHECKER_V1))
                     {
-                        using (var telistta = await (await res.GetFile(SHUTDOWN_CHECKER_V1)).GetContent())
+                        using (var content = await (await res.GetFile(SHUTDOWN_CHECKER_V1)).GetContent())
                         {
                             // Reset the remote content stream before copying so the whole file is
                             // taken, not just what follows an earlier read.
-                            telistta.Position = 0;
-                            await telistta.CopyToAsync(v1mem);
+                            content.Position = 0;
+                            await content.CopyToAsync(v1mem);
                         }
                     }
                     if (await res.ExistFile(SHUTDOWN_CHECKER_V2))
                     {
-                        using (var telistta = await (await res.GetFile(SHUTDOWN_CHECKER_V2)).GetContent())
+                        using (var content = await (await res.GetFile(SHUTDOWN_CHECKER_V2)).GetContent())
                         {
-                            telistta.Position = 0;
-                            await telistta.CopyToAsync(v2mem);
+                            content.Position = 0;
+                            await content.CopyToAsync(v2mem);
                         }
                     }
 
@@ -180,26 +180,26 @@ namespace ShutdownTaskChecker.BusinessLogic
                     //local and network data check
                     if (v1dats != null)
                     {
-                        foreach (var nurc1 in v1dats)
+                        foreach (var remote in v1dats)
                         {
-                            foreach (var nurc2 in tmps)
+                            foreach (var local in tmps)
                             {
-                                if (nurc1.Guid.Equals(nurc2.Guid))
+                                if (remote.Guid.Equals(local.Guid))
                                 {//duplication
-                                    nurc1.Note = ApplicationResource.CreateItemListLogicOverwriteNote.GetMessageAsAid();
+                                    remote.Note = ApplicationResource.CreateItemListLogicOverwriteNote.GetMessageAsAid();
                                 }
                             }
                         }
                     }
                     if (v2dats != null)
                     {
-                        foreach (var nurc1 in v2dats)
+                        foreach (var remote in v2dats)
                         {
-                            foreach (var nurc2 in tmps)
+                            foreach (var local in tmps)
                             {
-                                if (nurc1.Guid.Equals(nurc2.Guid))
+                                if (remote.Guid.Equals(local.Guid))
                                 {//duplication
-                                    nurc1.Note = ApplicationResource.CreateItemListLogicOverwriteNote.GetMessageAsAid();
+                                    remote.Note = ApplicationResource.CreateItemListLogicOverwriteNote.GetMessageAsAid();
                                 }
                             }
                         }
@@ -207,23 +207,23 @@ namespace ShutdownTaskChecker.BusinessLogic
 
                     // Version 1 and version 2 entries are shown together in one list; v2 items are
                     // added through their UserCheckItem type.
-                    var item = new ObservableCollection<UserCheckItem>();
+                    var remoteItems = new ObservableCollection<UserCheckItem>();
                     if (v1dats != null)
                     {
-                        foreach (var iii in v1dats)
+                        foreach (var remote in v1dats)
                         {
-                            item.Add(iii);
+                            remoteItems.Add(remote);
                         }
                     }
                     if (v2dats != null)
                     {
-                        foreach (var iii in v2dats)
+                        foreach (var remote in v2dats)
                         {
-                            item.Add(iii);
+                            remoteItems.Add(remote);
                         }
                     }
                    
-                    var vm = (ExternalItemsViewModel)RaiseShowWindowEvent(typeof(ExternalItems), typeof(ExternalItemsW8), item, true);
+                    var vm = (ExternalItemsViewModel)RaiseShowWindowEvent(typeof(ExternalItems), typeof(ExternalItemsW8), remoteItems, true);
                     if (vm.Result)
                     {
                         // Each selected remote entry overwrites the local entry with the same
@@ -302,8 +302,7 @@ namespace ShutdownTaskChecker.BusinessLogic
             // loop runs from the end.
             for (int i = dg.SelectedItems.Count - 1; i >= 0; i--)
             {
-                var tmp = (UserCheckItemV2)dg.SelectedItems[i];
-                _vm.TempItems.Remove(tmp);
+                _vm.TempItems.Remove((UserCheckItemV2)dg.SelectedItems[i]);
             }
         }
 
@@ -319,8 +318,8 @@ namespace ShutdownTaskChecker.BusinessLogic
                 // data file before the window closes.
                 app.CheckItems.Clear();//clear
                 app.CheckItems.CheckItemList = _vm.TempItems;
-                string telistpath = ApplicationDatas.GetCheckDataPath();
-                await XmlSerializerUtil.Save(app.CheckItems, telistpath);
+                string checkDataPath = ApplicationDatas.GetCheckDataPath();
+                await XmlSerializerUtil.Save(app.CheckItems, checkDataPath);
                 RaiseCloseWindowEvent();
             }
         }
@@ -376,7 +375,7 @@ namespace ShutdownTaskChecker.BusinessLogic
                             {
                                 con = new OneDrive(app.CommonDatas.OneDriveToken);
                             }
-                            catch (Exception e)
+                            catch (Exception)
                             {
                                 con = new OneDrive();
                             }
@@ -402,7 +401,7 @@ namespace ShutdownTaskChecker.BusinessLogic
                                 return false;
                             }
                         }
-                        catch (Exception e)
+                        catch (Exception)
                         {
                             await con.Disconnect();
                             return false;
@@ -429,10 +428,10 @@ namespace ShutdownTaskChecker.BusinessLogic
                     // in the uploaded file; only the v2 file is ever written.
                     if (await res.ExistFile(SHUTDOWN_CHECKER_V2))
                     {
-                        using (var telistta = await (await res.GetFile(SHUTDOWN_CHECKER_V2)).GetContent())
+                        using (var content = await (await res.GetFile(SHUTDOWN_CHECKER_V2)).GetContent())
                         {
-                            telistta.Position = 0;
-                            await telistta.CopyToAsync(mem);
+                            content.Position = 0;
+                            await content.CopyToAsync(mem);
                         }
                         mem.Position = 0;
                         items = await XmlSerializerUtil.Load<ObservableCollection<UserCheckItemV2>>(mem);

@@ -37,15 +37,15 @@ namespace ShutdownTaskChecker.BusinessLogic
 
         public void ImportCommand(object o)
         {
-            List<UserCheckItem> seleted = new List<UserCheckItem>();
+            List<UserCheckItem> selected = new List<UserCheckItem>();
             IList items = _vm.RaiseObtainingGridEvent().SelectedItems;
             // The cast to UserCheckItem throws if the grid holds any other row type; an empty
             // selection still sets Result to true, with an empty list.
             foreach (UserCheckItem item in items)
             {
-                seleted.Add(item);
+                selected.Add(item);
             }
-            _vm.SelectedItems = seleted;
+            _vm.SelectedItems = selected;
             _vm.Result = true;
             RaiseCloseWindowEvent();
         }

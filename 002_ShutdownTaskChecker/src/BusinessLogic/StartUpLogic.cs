@@ -190,16 +190,16 @@ namespace ShutdownTaskChecker.BusinessLogic
             await Task.Run(async () =>
             {
                 //ファイルの読み込みを行う
-                string path_login_except = ApplicationDatas.GetCheckDataPath();
+                string checkDataPath = ApplicationDatas.GetCheckDataPath();
                 //ファイルが存在する場合は、読み込みを行う（読み込みに失敗した場合は、空のデータを代入）
                 //ファイルが存在しない場合は、空のデータを代入する
-                if (Directory.Exists(Path.GetDirectoryName(path_login_except)) && File.Exists(path_login_except))
+                if (Directory.Exists(Path.GetDirectoryName(checkDataPath)) && File.Exists(checkDataPath))
                 {
                     try
                     {
                         // A file that cannot be read or parsed is replaced with an empty list, so
                         // start-up goes on.
-                        dat.CheckItems = await XmlSerializerUtil.Load<CheckItemListModel>(path_login_except);
+                        dat.CheckItems = await XmlSerializerUtil.Load<CheckItemListModel>(checkDataPath);
                     }
                     catch (Exception)//ファイルが存在するが、アクセス制限などにより開けない場合は、空のデータで初期化する
                     {
