@@ -39,8 +39,7 @@ namespace ShutdownTaskChecker.BusinessLogic
         {
             // A new collection is built on every load and replaces the bound one, so earlier edits
             // to the old collection are not kept here.
-            ObservableCollection<UserCheckItem> todoItems = ApplicationDatas.GetInstance().CheckItems.CreateToDoList();
-            _vm.CheckCollection = todoItems;
+            _vm.CheckCollection = ApplicationDatas.GetInstance().CheckItems.CreateToDoList();
         }
         /// <summary>
         /// 画面を閉じるコマンド

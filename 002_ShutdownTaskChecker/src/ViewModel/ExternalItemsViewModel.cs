@@ -147,8 +147,7 @@ namespace ShutdownTaskChecker.ViewModel
             // This throws InvalidCastException unless data is an
             // ObservableCollection<UserCheckItem>. Null passes the cast and clears the list. The
             // collection is kept by reference, so the caller and the grid share the same instance.
-            var lst = (ObservableCollection<UserCheckItem>)data;
-            this.ExternalList = lst;
+            this.ExternalList = (ObservableCollection<UserCheckItem>)data;
         }
 
         #endregion

@@ -91,32 +91,32 @@ namespace ShutdownTaskChecker.ViewModel
             // CanExecute is queried again.
             CreateItemListCommand = new GenericCommand(o =>
             {
-                return !IsWindowOpened ? true : false;
+                return !IsWindowOpened;
             },this);
 
             TodoCheckCommand = new GenericCommand(o =>
             {
-                return !IsWindowOpened ? true : false;
+                return !IsWindowOpened;
             }, this);
 
             LogViewerCommand = new GenericCommand(o =>
             {
-                return !IsWindowOpened ? true : false;
+                return !IsWindowOpened;
             }, this);
 
             LocalizeCommand = new GenericCommand(o =>
             {
-                return !IsWindowOpened ? true : false;
+                return !IsWindowOpened;
             }, this);
 
             AboutCommand = new GenericCommand(o =>
             {
-                return !IsWindowOpened ? true : false;
+                return !IsWindowOpened;
             }, this);
 
             EndCommand = new GenericCommand(o =>
             {
-                return !IsWindowOpened ? true : false;
+                return !IsWindowOpened;
             }, this);
         }
 
