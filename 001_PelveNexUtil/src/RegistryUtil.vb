@@ -92,9 +92,8 @@ Public Class RegistryUtil
     ''' DeleteSubKeyTree throws if the key is absent.
     ''' </summary>
     Public Shared Sub RemoveExtention(extension As String, product As Microsoft.VisualBasic.ApplicationServices.AssemblyInfo)
-        Dim progId As String = GetFileType(product)
         Dim reg As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.ClassesRoot
-        reg.DeleteSubKeyTree([extension])
+        reg.DeleteSubKeyTree(extension)
         reg.Close()
     End Sub
 

@@ -57,8 +57,8 @@ Public Class SettingUtil(Of T1)
         Dim value As T1
         ' UTF-8 without BOM, the same encoding WriteSetting uses.
         Using sr As New StreamReader(xmlPath, New System.Text.UTF8Encoding(False))
-            Dim sur As New System.Xml.Serialization.XmlSerializer(GetType(T1))
-            value = CType(sur.Deserialize(sr), T1)
+            Dim xs As New System.Xml.Serialization.XmlSerializer(GetType(T1))
+            value = CType(xs.Deserialize(sr), T1)
         End Using
         Return value
     End Function

@@ -24,7 +24,7 @@ Namespace ValueConverter
             End If
             ' value must name a field of SHSTOCKICONID. An unknown name makes GetField return
             ' Nothing and this line throws.
-            Dim sslid As NativeMethods.SHSTOCKICONID = CType(GetType(NativeMethods.SHSTOCKICONID).GetField(value.ToString()).GetValue(Nothing), NativeMethods.SHSTOCKICONID)
+            Dim siid As NativeMethods.SHSTOCKICONID = CType(GetType(NativeMethods.SHSTOCKICONID).GetField(value.ToString()).GetValue(Nothing), NativeMethods.SHSTOCKICONID)
             Dim shGsiType As Type = GetType(NativeMethods.SHGSI)
             ' Without a parameter the flag stays SHGSI_ICONLOCATION. Otherwise parameter must name
             ' an SHGSI field.
@@ -32,7 +32,7 @@ Namespace ValueConverter
             If Not String.IsNullOrEmpty(DirectCast(parameter, String)) Then
                 shGsi = CType(shGsiType.GetField(parameter.ToString()).GetValue(Nothing), NativeMethods.SHGSI)
             End If
-            Dim img As Windows.Media.ImageSource = NativeMethods.GetImageSource(NativeMethods.GetSystemIcon(sslid, shGsi).ToBitmap())
+            Dim img As Windows.Media.ImageSource = NativeMethods.GetImageSource(NativeMethods.GetSystemIcon(siid, shGsi).ToBitmap())
             _iconCache.Add(sb.ToString(), img)
             Return img
         End Function
